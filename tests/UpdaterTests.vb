@@ -68,6 +68,18 @@ Public Class UpdaterTests
         Xdo("key " & keys)
     End Sub
 
+    ' VERSION CHECK, DOWNLOAD and keys at "Start ACARS": the served client is installed and the updater ends.
+    ' Returns what the updater and the client it started wrote.
+    Private Function Install(keys As String) As String
+        StartUpdater()
+        Click(VersionCheck)
+        DownloadUntil("^Start ACARS$")
+        Answer("^Start ACARS$", keys)
+        Assert.True(Updater.WaitForExit(30000))
+        Assert.Equal(IO.File.ReadAllBytes(ServedBin), IO.File.ReadAllBytes(Path.Combine(Folder, "fsacars.exe")))
+        Return Updater.StandardOutput.ReadToEnd()
+    End Function
+
     Private Sub Write(file As String, text As String)
         IO.File.WriteAllText(Path.Combine(Folder, file), text)
     End Sub
@@ -87,14 +99,9 @@ Public Class UpdaterTests
     Public Sub UpdatesAnOldClientAndStartsIt()
         Write("version.txt", "1.0" & vbCrLf)
         Write("fsacars.exe", "old")
-        StartUpdater()
-        Click(VersionCheck)
-        DownloadUntil("^Start ACARS$")
-        Answer("^Start ACARS$", "Return")
-        Assert.True(Updater.WaitForExit(30000))
-        Assert.Equal(IO.File.ReadAllBytes(ServedBin), IO.File.ReadAllBytes(Path.Combine(Folder, "fsacars.exe")))
+        Dim output As String = Install("Return")
         Assert.Equal("2.0", IO.File.ReadAllLines(Path.Combine(Folder, "version.txt"))(0))
-        Assert.Contains("ACARS client started", Updater.StandardOutput.ReadToEnd())
+        Assert.Contains("ACARS client started", output)
     End Sub
 
     <Fact>
@@ -112,13 +119,7 @@ Public Class UpdaterTests
     <Fact>
     Public Sub MissingClientCountsAsOldAndIsInstalled()
         Write("version.txt", "2.0" & vbCrLf)
-        StartUpdater()
-        Click(VersionCheck)
-        DownloadUntil("^Start ACARS$")
-        Answer("^Start ACARS$", "Tab Return")
-        Assert.True(Updater.WaitForExit(30000))
-        Assert.Equal(IO.File.ReadAllBytes(ServedBin), IO.File.ReadAllBytes(Path.Combine(Folder, "fsacars.exe")))
-        Assert.DoesNotContain("ACARS client started", Updater.StandardOutput.ReadToEnd())
+        Assert.DoesNotContain("ACARS client started", Install("Tab Return"))
     End Sub
 
     <Fact>
