@@ -15,10 +15,11 @@ Public Class Form1
         pbar.Value = 10
         Try
             wClient.Credentials = New NetworkCredential("", "")
-            idVersion = wClient.DownloadString(New Uri("http://updates.example/update/version.txt"))
+            idVersion = wClient.DownloadString(New Uri("http://updates.example/update/version.txt")).Trim()
             pbar.Value = 25
         Catch ex As Exception
             MsgBox(ex.Message)
+            Button1.Enabled = True
             Exit Sub
         End Try
         While wClient.IsBusy
@@ -52,6 +53,7 @@ Public Class Form1
         Dim accessFSACARS() As Process = System.Diagnostics.Process.GetProcessesByName("fsacars")
         For Each p As Process In accessFSACARS
             MsgBox("Unable to update. Close ACARS before continuing.")
+            Button2.Enabled = True
             Exit Sub
         Next
         Dim fsacarsProcesses() As Process = System.Diagnostics.Process.GetProcessesByName("fsacars")
@@ -66,6 +68,7 @@ Public Class Form1
             pbar.Value = 20
         Catch ex As Exception
             MsgBox(ex.Message)
+            Button2.Enabled = True
             Exit Sub
         End Try
         While wClient.IsBusy
