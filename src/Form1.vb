@@ -50,13 +50,13 @@ Public Class Form1
 
     Private Sub Button2_Click(sender As System.Object, e As System.EventArgs) Handles Button2.Click
         Button2.Enabled = False
-        Dim accessFSACARS() As Process = System.Diagnostics.Process.GetProcessesByName("fsacars")
+        Dim accessFSACARS() As Process = Process.GetProcessesByName("fsacars")
         For Each p As Process In accessFSACARS
             MsgBox("Unable to update. Close ACARS before continuing.")
             Button2.Enabled = True
             Exit Sub
         Next
-        Dim fsacarsProcesses() As Process = System.Diagnostics.Process.GetProcessesByName("fsacars")
+        Dim fsacarsProcesses() As Process = Process.GetProcessesByName("fsacars")
         For Each p As Process In fsacarsProcesses
             p.Kill()
         Next
